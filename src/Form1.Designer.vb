@@ -1,0 +1,461 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Form 覆寫 Dispose 以清除元件清單。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    '為 Windows Form 設計工具的必要項
+    Private components As System.ComponentModel.IContainer
+
+    '注意: 以下為 Windows Form 設計工具所需的程序
+    '可以使用 Windows Form 設計工具進行修改。
+    '請不要使用程式碼編輯器進行修改。
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.GroupBox_DO0 = New System.Windows.Forms.GroupBox
+        Me.Button_DO15 = New System.Windows.Forms.Button
+        Me.Button_DO9 = New System.Windows.Forms.Button
+        Me.Button_DO10 = New System.Windows.Forms.Button
+        Me.Button_DO11 = New System.Windows.Forms.Button
+        Me.Button_DO12 = New System.Windows.Forms.Button
+        Me.Button_DO13 = New System.Windows.Forms.Button
+        Me.Button_DO14 = New System.Windows.Forms.Button
+        Me.Button_DO8 = New System.Windows.Forms.Button
+        Me.Button_DO7 = New System.Windows.Forms.Button
+        Me.Button_DO1 = New System.Windows.Forms.Button
+        Me.Button_DO2 = New System.Windows.Forms.Button
+        Me.Button_DO3 = New System.Windows.Forms.Button
+        Me.Button_DO4 = New System.Windows.Forms.Button
+        Me.Button_DO5 = New System.Windows.Forms.Button
+        Me.Button_DO6 = New System.Windows.Forms.Button
+        Me.Button_DO0 = New System.Windows.Forms.Button
+        Me.Button_DI1 = New System.Windows.Forms.Button
+        Me.Button_DI2 = New System.Windows.Forms.Button
+        Me.Button_DI3 = New System.Windows.Forms.Button
+        Me.Button_DI0 = New System.Windows.Forms.Button
+        Me.Button_DI4 = New System.Windows.Forms.Button
+        Me.Button_DI7 = New System.Windows.Forms.Button
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox
+        Me.Button_DI15 = New System.Windows.Forms.Button
+        Me.Button_DI9 = New System.Windows.Forms.Button
+        Me.Button_DI10 = New System.Windows.Forms.Button
+        Me.Button_DI11 = New System.Windows.Forms.Button
+        Me.Button_DI12 = New System.Windows.Forms.Button
+        Me.Button_DI13 = New System.Windows.Forms.Button
+        Me.Button_DI14 = New System.Windows.Forms.Button
+        Me.Button_DI8 = New System.Windows.Forms.Button
+        Me.Button_DI5 = New System.Windows.Forms.Button
+        Me.Button_DI6 = New System.Windows.Forms.Button
+        Me.Button_ReadDI = New System.Windows.Forms.Button
+        Me.GroupBox_DO0.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GroupBox_DO0
+        '
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO15)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO9)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO10)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO11)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO12)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO13)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO14)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO8)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO7)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO1)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO2)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO3)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO4)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO5)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO6)
+        Me.GroupBox_DO0.Controls.Add(Me.Button_DO0)
+        Me.GroupBox_DO0.Location = New System.Drawing.Point(12, 12)
+        Me.GroupBox_DO0.Name = "GroupBox_DO0"
+        Me.GroupBox_DO0.Size = New System.Drawing.Size(223, 323)
+        Me.GroupBox_DO0.TabIndex = 0
+        Me.GroupBox_DO0.TabStop = False
+        Me.GroupBox_DO0.Text = "DO"
+        '
+        'Button_DO15
+        '
+        Me.Button_DO15.Location = New System.Drawing.Point(126, 288)
+        Me.Button_DO15.Name = "Button_DO15"
+        Me.Button_DO15.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO15.TabIndex = 16
+        Me.Button_DO15.Text = "DO15[OFF]"
+        Me.Button_DO15.UseVisualStyleBackColor = True
+        '
+        'Button_DO9
+        '
+        Me.Button_DO9.Location = New System.Drawing.Point(126, 59)
+        Me.Button_DO9.Name = "Button_DO9"
+        Me.Button_DO9.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO9.TabIndex = 10
+        Me.Button_DO9.Text = "DO9[OFF]"
+        Me.Button_DO9.UseVisualStyleBackColor = True
+        '
+        'Button_DO10
+        '
+        Me.Button_DO10.Location = New System.Drawing.Point(126, 96)
+        Me.Button_DO10.Name = "Button_DO10"
+        Me.Button_DO10.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO10.TabIndex = 11
+        Me.Button_DO10.Text = "DO10[OFF]"
+        Me.Button_DO10.UseVisualStyleBackColor = True
+        '
+        'Button_DO11
+        '
+        Me.Button_DO11.Location = New System.Drawing.Point(126, 138)
+        Me.Button_DO11.Name = "Button_DO11"
+        Me.Button_DO11.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO11.TabIndex = 12
+        Me.Button_DO11.Text = "DO11[OFF]"
+        Me.Button_DO11.UseVisualStyleBackColor = True
+        '
+        'Button_DO12
+        '
+        Me.Button_DO12.Location = New System.Drawing.Point(126, 176)
+        Me.Button_DO12.Name = "Button_DO12"
+        Me.Button_DO12.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO12.TabIndex = 13
+        Me.Button_DO12.Text = "DO12[OFF]"
+        Me.Button_DO12.UseVisualStyleBackColor = True
+        '
+        'Button_DO13
+        '
+        Me.Button_DO13.Location = New System.Drawing.Point(126, 212)
+        Me.Button_DO13.Name = "Button_DO13"
+        Me.Button_DO13.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO13.TabIndex = 14
+        Me.Button_DO13.Text = "DO13[OFF]"
+        Me.Button_DO13.UseVisualStyleBackColor = True
+        '
+        'Button_DO14
+        '
+        Me.Button_DO14.Location = New System.Drawing.Point(126, 251)
+        Me.Button_DO14.Name = "Button_DO14"
+        Me.Button_DO14.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO14.TabIndex = 15
+        Me.Button_DO14.Text = "DO14[OFF]"
+        Me.Button_DO14.UseVisualStyleBackColor = True
+        '
+        'Button_DO8
+        '
+        Me.Button_DO8.Location = New System.Drawing.Point(126, 21)
+        Me.Button_DO8.Name = "Button_DO8"
+        Me.Button_DO8.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO8.TabIndex = 9
+        Me.Button_DO8.Text = "DO8[OFF]"
+        Me.Button_DO8.UseVisualStyleBackColor = True
+        '
+        'Button_DO7
+        '
+        Me.Button_DO7.Location = New System.Drawing.Point(26, 288)
+        Me.Button_DO7.Name = "Button_DO7"
+        Me.Button_DO7.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO7.TabIndex = 8
+        Me.Button_DO7.Text = "DO7[OFF]"
+        Me.Button_DO7.UseVisualStyleBackColor = True
+        '
+        'Button_DO1
+        '
+        Me.Button_DO1.Location = New System.Drawing.Point(26, 59)
+        Me.Button_DO1.Name = "Button_DO1"
+        Me.Button_DO1.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO1.TabIndex = 2
+        Me.Button_DO1.Text = "DO1[OFF]"
+        Me.Button_DO1.UseVisualStyleBackColor = True
+        '
+        'Button_DO2
+        '
+        Me.Button_DO2.Location = New System.Drawing.Point(26, 96)
+        Me.Button_DO2.Name = "Button_DO2"
+        Me.Button_DO2.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO2.TabIndex = 3
+        Me.Button_DO2.Text = "DO2[OFF]"
+        Me.Button_DO2.UseVisualStyleBackColor = True
+        '
+        'Button_DO3
+        '
+        Me.Button_DO3.Location = New System.Drawing.Point(26, 138)
+        Me.Button_DO3.Name = "Button_DO3"
+        Me.Button_DO3.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO3.TabIndex = 4
+        Me.Button_DO3.Text = "DO3[OFF]"
+        Me.Button_DO3.UseVisualStyleBackColor = True
+        '
+        'Button_DO4
+        '
+        Me.Button_DO4.Location = New System.Drawing.Point(26, 176)
+        Me.Button_DO4.Name = "Button_DO4"
+        Me.Button_DO4.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO4.TabIndex = 5
+        Me.Button_DO4.Text = "DO4[OFF]"
+        Me.Button_DO4.UseVisualStyleBackColor = True
+        '
+        'Button_DO5
+        '
+        Me.Button_DO5.Location = New System.Drawing.Point(26, 212)
+        Me.Button_DO5.Name = "Button_DO5"
+        Me.Button_DO5.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO5.TabIndex = 6
+        Me.Button_DO5.Text = "DO5[OFF]"
+        Me.Button_DO5.UseVisualStyleBackColor = True
+        '
+        'Button_DO6
+        '
+        Me.Button_DO6.Location = New System.Drawing.Point(26, 251)
+        Me.Button_DO6.Name = "Button_DO6"
+        Me.Button_DO6.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO6.TabIndex = 7
+        Me.Button_DO6.Text = "DO6[OFF]"
+        Me.Button_DO6.UseVisualStyleBackColor = True
+        '
+        'Button_DO0
+        '
+        Me.Button_DO0.Location = New System.Drawing.Point(26, 21)
+        Me.Button_DO0.Name = "Button_DO0"
+        Me.Button_DO0.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DO0.TabIndex = 1
+        Me.Button_DO0.Text = "DO0[OFF]"
+        Me.Button_DO0.UseVisualStyleBackColor = True
+        '
+        'Button_DI1
+        '
+        Me.Button_DI1.Location = New System.Drawing.Point(26, 59)
+        Me.Button_DI1.Name = "Button_DI1"
+        Me.Button_DI1.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI1.TabIndex = 2
+        Me.Button_DI1.Text = "DI1[OFF]"
+        Me.Button_DI1.UseVisualStyleBackColor = True
+        '
+        'Button_DI2
+        '
+        Me.Button_DI2.Location = New System.Drawing.Point(26, 96)
+        Me.Button_DI2.Name = "Button_DI2"
+        Me.Button_DI2.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI2.TabIndex = 3
+        Me.Button_DI2.Text = "DI2[OFF]"
+        Me.Button_DI2.UseVisualStyleBackColor = True
+        '
+        'Button_DI3
+        '
+        Me.Button_DI3.Location = New System.Drawing.Point(26, 138)
+        Me.Button_DI3.Name = "Button_DI3"
+        Me.Button_DI3.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI3.TabIndex = 4
+        Me.Button_DI3.Text = "DI3[OFF]"
+        Me.Button_DI3.UseVisualStyleBackColor = True
+        '
+        'Button_DI0
+        '
+        Me.Button_DI0.Location = New System.Drawing.Point(26, 21)
+        Me.Button_DI0.Name = "Button_DI0"
+        Me.Button_DI0.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI0.TabIndex = 1
+        Me.Button_DI0.Text = "DI0[OFF]"
+        Me.Button_DI0.UseVisualStyleBackColor = True
+        '
+        'Button_DI4
+        '
+        Me.Button_DI4.Location = New System.Drawing.Point(26, 176)
+        Me.Button_DI4.Name = "Button_DI4"
+        Me.Button_DI4.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI4.TabIndex = 5
+        Me.Button_DI4.Text = "DI4[OFF]"
+        Me.Button_DI4.UseVisualStyleBackColor = True
+        '
+        'Button_DI7
+        '
+        Me.Button_DI7.Location = New System.Drawing.Point(26, 288)
+        Me.Button_DI7.Name = "Button_DI7"
+        Me.Button_DI7.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI7.TabIndex = 8
+        Me.Button_DI7.Text = "DI7[OFF]"
+        Me.Button_DI7.UseVisualStyleBackColor = True
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Button_DI15)
+        Me.GroupBox1.Controls.Add(Me.Button_DI9)
+        Me.GroupBox1.Controls.Add(Me.Button_DI10)
+        Me.GroupBox1.Controls.Add(Me.Button_DI11)
+        Me.GroupBox1.Controls.Add(Me.Button_DI12)
+        Me.GroupBox1.Controls.Add(Me.Button_DI13)
+        Me.GroupBox1.Controls.Add(Me.Button_DI14)
+        Me.GroupBox1.Controls.Add(Me.Button_DI8)
+        Me.GroupBox1.Controls.Add(Me.Button_DI7)
+        Me.GroupBox1.Controls.Add(Me.Button_DI1)
+        Me.GroupBox1.Controls.Add(Me.Button_DI2)
+        Me.GroupBox1.Controls.Add(Me.Button_DI3)
+        Me.GroupBox1.Controls.Add(Me.Button_DI4)
+        Me.GroupBox1.Controls.Add(Me.Button_DI5)
+        Me.GroupBox1.Controls.Add(Me.Button_DI6)
+        Me.GroupBox1.Controls.Add(Me.Button_DI0)
+        Me.GroupBox1.Location = New System.Drawing.Point(262, 12)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(221, 323)
+        Me.GroupBox1.TabIndex = 8
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "DI"
+        '
+        'Button_DI15
+        '
+        Me.Button_DI15.Location = New System.Drawing.Point(125, 288)
+        Me.Button_DI15.Name = "Button_DI15"
+        Me.Button_DI15.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI15.TabIndex = 16
+        Me.Button_DI15.Text = "DI15[OFF]"
+        Me.Button_DI15.UseVisualStyleBackColor = True
+        '
+        'Button_DI9
+        '
+        Me.Button_DI9.Location = New System.Drawing.Point(125, 59)
+        Me.Button_DI9.Name = "Button_DI9"
+        Me.Button_DI9.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI9.TabIndex = 10
+        Me.Button_DI9.Text = "DI9[OFF]"
+        Me.Button_DI9.UseVisualStyleBackColor = True
+        '
+        'Button_DI10
+        '
+        Me.Button_DI10.Location = New System.Drawing.Point(125, 96)
+        Me.Button_DI10.Name = "Button_DI10"
+        Me.Button_DI10.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI10.TabIndex = 11
+        Me.Button_DI10.Text = "DI10[OFF]"
+        Me.Button_DI10.UseVisualStyleBackColor = True
+        '
+        'Button_DI11
+        '
+        Me.Button_DI11.Location = New System.Drawing.Point(125, 138)
+        Me.Button_DI11.Name = "Button_DI11"
+        Me.Button_DI11.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI11.TabIndex = 12
+        Me.Button_DI11.Text = "DI11[OFF]"
+        Me.Button_DI11.UseVisualStyleBackColor = True
+        '
+        'Button_DI12
+        '
+        Me.Button_DI12.Location = New System.Drawing.Point(125, 176)
+        Me.Button_DI12.Name = "Button_DI12"
+        Me.Button_DI12.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI12.TabIndex = 13
+        Me.Button_DI12.Text = "DI12[OFF]"
+        Me.Button_DI12.UseVisualStyleBackColor = True
+        '
+        'Button_DI13
+        '
+        Me.Button_DI13.Location = New System.Drawing.Point(125, 212)
+        Me.Button_DI13.Name = "Button_DI13"
+        Me.Button_DI13.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI13.TabIndex = 14
+        Me.Button_DI13.Text = "DI13[OFF]"
+        Me.Button_DI13.UseVisualStyleBackColor = True
+        '
+        'Button_DI14
+        '
+        Me.Button_DI14.Location = New System.Drawing.Point(125, 251)
+        Me.Button_DI14.Name = "Button_DI14"
+        Me.Button_DI14.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI14.TabIndex = 15
+        Me.Button_DI14.Text = "DI14[OFF]"
+        Me.Button_DI14.UseVisualStyleBackColor = True
+        '
+        'Button_DI8
+        '
+        Me.Button_DI8.Location = New System.Drawing.Point(125, 21)
+        Me.Button_DI8.Name = "Button_DI8"
+        Me.Button_DI8.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI8.TabIndex = 9
+        Me.Button_DI8.Text = "DI8[OFF]"
+        Me.Button_DI8.UseVisualStyleBackColor = True
+        '
+        'Button_DI5
+        '
+        Me.Button_DI5.Location = New System.Drawing.Point(26, 212)
+        Me.Button_DI5.Name = "Button_DI5"
+        Me.Button_DI5.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI5.TabIndex = 6
+        Me.Button_DI5.Text = "DI5[OFF]"
+        Me.Button_DI5.UseVisualStyleBackColor = True
+        '
+        'Button_DI6
+        '
+        Me.Button_DI6.Location = New System.Drawing.Point(26, 251)
+        Me.Button_DI6.Name = "Button_DI6"
+        Me.Button_DI6.Size = New System.Drawing.Size(75, 23)
+        Me.Button_DI6.TabIndex = 7
+        Me.Button_DI6.Text = "DI6[OFF]"
+        Me.Button_DI6.UseVisualStyleBackColor = True
+        '
+        'Button_ReadDI
+        '
+        Me.Button_ReadDI.Location = New System.Drawing.Point(288, 356)
+        Me.Button_ReadDI.Name = "Button_ReadDI"
+        Me.Button_ReadDI.Size = New System.Drawing.Size(179, 26)
+        Me.Button_ReadDI.TabIndex = 9
+        Me.Button_ReadDI.Text = "ReadDI"
+        Me.Button_ReadDI.UseVisualStyleBackColor = True
+        '
+        'Form1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(499, 408)
+        Me.Controls.Add(Me.Button_ReadDI)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.GroupBox_DO0)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "Form1"
+        Me.Text = "PCI8302_DIO"
+        Me.GroupBox_DO0.ResumeLayout(False)
+        Me.GroupBox1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents GroupBox_DO0 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button_DO0 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO7 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO1 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO2 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO3 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO4 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO5 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO6 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI1 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI2 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI3 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI0 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI4 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI7 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button_DI5 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI6 As System.Windows.Forms.Button
+    Friend WithEvents Button_ReadDI As System.Windows.Forms.Button
+    Friend WithEvents Button_DO15 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO9 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO10 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO11 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO12 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO13 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO14 As System.Windows.Forms.Button
+    Friend WithEvents Button_DO8 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI15 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI9 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI10 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI11 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI12 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI13 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI14 As System.Windows.Forms.Button
+    Friend WithEvents Button_DI8 As System.Windows.Forms.Button
+
+End Class
