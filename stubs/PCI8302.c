@@ -4,7 +4,6 @@
  * open, DI holds the 16 input bytes and DO gets the 16 output bytes, as decimal values. */
 #include <stdio.h>
 #include <stdlib.h>
-#include <sys/stat.h>
 
 #define CHANNELS 16
 #define HANDLE ((void *)1)
@@ -35,12 +34,12 @@ static int is_open(void *hDevice)
 void *PCI8302_CreateDevice(int DeviceLgcID)
 {
     const char *card = getenv("PCI8302_CARD");
-    struct stat st;
     char path[4096];
     FILE *f;
     void *result = (void *)-1;
 
-    if (card && DeviceLgcID == 0 && stat(card, &st) == 0 && S_ISDIR(st.st_mode)) {
+    if (card && DeviceLgcID == 0) {
+        /* Fails too when the card folder is missing or is not a folder. */
         card_path(path, sizeof path, "open");
         f = fopen(path, "w");
         if (f) {
