@@ -201,7 +201,11 @@ Module PCI8302
     ''' the Read/WriteRegister calls take.
     ''' </summary>
     Declare Ansi Function PCI8302_GetDeviceAddr Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef LinearAddr As UInteger, ByRef PhysAddr As UInteger, ByVal RegisterID As Integer) As Boolean
-    Declare Ansi Function PCI8302_GetDeviceBar Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal pulPCIBar As UInteger) As Boolean
+    ''' <summary>
+    ''' Same buffer rule as the AD reads: pass the first element of a UInteger array with room for
+    ''' every base address register of the card (a PCI function has six).
+    ''' </summary>
+    Declare Ansi Function PCI8302_GetDeviceBar Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef pulPCIBar As UInteger) As Boolean
     '-----------
     Declare Ansi Function PCI8302_GetDevVersion Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef pulFmwVersion As UInteger, ByRef pulDriverVersion As UInteger) As Boolean
 
@@ -230,7 +234,7 @@ Module PCI8302
     Declare Ansi Function PCI8302_ReadPortULong Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal nPort As UInteger) As UInteger
     '--------------------
     '---------------------
-    Declare Ansi Function PCI8302_CreateFileObject Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef strFileName As String, ByVal Mode As Integer) As IntPtr
+    Declare Ansi Function PCI8302_CreateFileObject Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal strFileName As String, ByVal Mode As Integer) As IntPtr
     ''' <summary>
     ''' Sizes here are in bytes, while the AD read calls count 16-bit words. 1024 samples therefore
     ''' need nWriteSizeBytes = 2048.
@@ -244,7 +248,7 @@ Module PCI8302
     Declare Ansi Function PCI8302_GetFileLength Lib "PCI8302" (ByVal hFileObject As IntPtr) As UInteger
     Declare Ansi Function PCI8302_ReleaseFile Lib "PCI8302" (ByVal hFileObject As IntPtr) As Boolean
     '--------------------
-    Declare Ansi Function PCI8302_GetDiskFreeBytes Lib "PCI8302" (ByRef strDiskName As String) As ULong
+    Declare Ansi Function PCI8302_GetDiskFreeBytes Lib "PCI8302" (ByVal strDiskName As String) As ULong
     '--------------------
     Declare Ansi Function PCI8302_CreateSystemEvent Lib "PCI8302" () As IntPtr
     Declare Ansi Function PCI8302_ReleaseSystemEvent Lib "PCI8302" (ByVal hEvent As IntPtr) As Boolean
@@ -252,16 +256,19 @@ Module PCI8302
     Declare Ansi Function PCI8302_DelayTimeUs Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal nTimeUs As Integer) As Boolean
 
     '-------------------- 
-    Declare Ansi Function PCI8302_SaveParaInt Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef strParaName As String, ByVal nValue As Integer) As Boolean
-    Declare Ansi Function PCI8302_LoadParaInt Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef strParaName As String, ByVal nDefaultVal As Integer) As UInteger
-    Declare Ansi Function PCI8302_SaveParaString Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef strParaName As String, ByRef strParaVal As String) As Boolean
+    Declare Ansi Function PCI8302_SaveParaInt Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal strParaName As String, ByVal nValue As Integer) As Boolean
+    Declare Ansi Function PCI8302_LoadParaInt Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal strParaName As String, ByVal nDefaultVal As Integer) As UInteger
+    Declare Ansi Function PCI8302_SaveParaString Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal strParaName As String, ByVal strParaVal As String) As Boolean
     ''' <summary>
-    ''' strParaVal is ByRef so the loaded value can be written back into it; strDefaultVal is ByRef
-    ''' as well.
+    ''' Every String here goes ByVal, which a Declare passes as the text itself. The driver writes the
+    ''' loaded value into strParaVal, which is copied back: give it room first, e.g. Space(256).
     ''' </summary>
-    Declare Ansi Function PCI8302_LoadParaString Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef strParaName As String, ByRef strParaVal As String, ByRef strDefaultVal As String) As Boolean
+    Declare Ansi Function PCI8302_LoadParaString Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal strParaName As String, ByVal strParaVal As String, ByVal strDefaultVal As String) As Boolean
 
     '--------------------   
-    Declare Ansi Function PCI8302_GetLastErrorEx Lib "PCI8302" (ByRef strFuncName As String, ByRef strErrorMsg As String) As UInteger
-    Declare Ansi Function PCI8302_RemoveLastErrorEx Lib "PCI8302" (ByRef strFuncName As String) As Boolean
+    ''' <summary>
+    ''' strErrorMsg gets the message as strParaVal of PCI8302_LoadParaString gets its value.
+    ''' </summary>
+    Declare Ansi Function PCI8302_GetLastErrorEx Lib "PCI8302" (ByVal strFuncName As String, ByVal strErrorMsg As String) As UInteger
+    Declare Ansi Function PCI8302_RemoveLastErrorEx Lib "PCI8302" (ByVal strFuncName As String) As Boolean
 End Module
