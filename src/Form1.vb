@@ -10,7 +10,7 @@ Public Class Form1
     ''' "[OFF]" texts the designer gives every DO button.
     ''' </summary>
     Dim bDOSts(15) As Byte
-    Dim buttON(15) As Button
+    Dim button(15) As Button
     Dim Index As Integer
     Dim hDevice As Integer
     Dim DeviceID As Integer
@@ -18,7 +18,7 @@ Public Class Form1
     ''' <summary>
     ''' Reads all sixteen inputs in one call, then relabels each DI button from bDISts.
     ''' </summary>
-    Private Sub ButtON_ReadDI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_ReadDI.Click
+    Private Sub Button_ReadDI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_ReadDI.Click
         ' Only element 0 is passed, and the call carries no channel number.
         If PCI8302_GetDeviceDI(hDevice, bDISts(0)) = False Then
             MsgBox("PCI8302_GetDeviceDI Error..... ")
@@ -143,7 +143,7 @@ Public Class Form1
     ''' Toggles output 0. The same steps are repeated in each DO handler with only the index
     ''' changed.
     ''' </summary>
-    Private Sub ButtON_DO0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO0.Click
+    Private Sub Button_DO0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO0.Click
         ' The stored byte and the button text are flipped before the handle is checked. Without a
         ' card, the panel still toggles what it shows, but nothing reaches the hardware.
         If bDOSts(0) = 1 Then
@@ -169,7 +169,7 @@ Public Class Form1
     ''' <summary>
     ''' Same steps as output 0 with index 1. The call below still passes bDOSts(0), not bDOSts(1).
     ''' </summary>
-    Private Sub ButtON_DO1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO1.Click
+    Private Sub Button_DO1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO1.Click
         If bDOSts(1) = 1 Then
             Button_DO1.Text = "DO1[OFF]"
             bDOSts(1) = 0
@@ -187,7 +187,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO2.Click
+    Private Sub Button_DO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO2.Click
         If bDOSts(2) = 1 Then
             Button_DO2.Text = "DO2[OFF]"
             bDOSts(2) = 0
@@ -203,7 +203,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO3.Click
+    Private Sub Button_DO3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO3.Click
         If bDOSts(3) = 1 Then
             Button_DO3.Text = "DO3[OFF]"
             bDOSts(3) = 0
@@ -219,7 +219,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO4.Click
+    Private Sub Button_DO4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO4.Click
         If bDOSts(4) = 1 Then
             Button_DO4.Text = "DO4[OFF]"
             bDOSts(4) = 0
@@ -235,7 +235,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO5.Click
+    Private Sub Button_DO5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO5.Click
         If bDOSts(5) = 1 Then
             Button_DO5.Text = "DO5[OFF]"
             bDOSts(5) = 0
@@ -251,7 +251,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO6.Click
+    Private Sub Button_DO6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO6.Click
         If bDOSts(6) = 1 Then
             Button_DO6.Text = "DO6[OFF]"
             bDOSts(6) = 0
@@ -267,7 +267,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO7.Click
+    Private Sub Button_DO7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO7.Click
         If bDOSts(7) = 1 Then
             Button_DO7.Text = "DO7[OFF]"
             bDOSts(7) = 0
@@ -283,7 +283,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO8.Click
+    Private Sub Button_DO8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO8.Click
         If bDOSts(8) = 1 Then
             Button_DO8.Text = "DO8[OFF]"
             bDOSts(8) = 0
@@ -299,7 +299,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO9.Click
+    Private Sub Button_DO9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO9.Click
         If bDOSts(9) = 1 Then
             Button_DO9.Text = "DO9[OFF]"
             bDOSts(9) = 0
@@ -315,7 +315,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO10.Click
+    Private Sub Button_DO10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO10.Click
         If bDOSts(10) = 1 Then
             Button_DO10.Text = "DO10[OFF]"
             bDOSts(10) = 0
@@ -331,7 +331,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO11.Click
+    Private Sub Button_DO11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO11.Click
         If bDOSts(11) = 1 Then
             Button_DO11.Text = "DO11[OFF]"
             bDOSts(11) = 0
@@ -347,7 +347,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO12.Click
+    Private Sub Button_DO12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO12.Click
         If bDOSts(12) = 1 Then
             Button_DO12.Text = "DO12[OFF]"
             bDOSts(12) = 0
@@ -363,7 +363,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO13.Click
+    Private Sub Button_DO13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO13.Click
         If bDOSts(13) = 1 Then
             Button_DO13.Text = "DO13[OFF]"
             bDOSts(13) = 0
@@ -379,7 +379,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub ButtON_DO14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO14.Click
+    Private Sub Button_DO14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO14.Click
         If bDOSts(14) = 1 Then
             Button_DO14.Text = "DO14[OFF]"
             bDOSts(14) = 0
@@ -399,7 +399,7 @@ Public Class Form1
     ''' Last output, index 15, which is the upper bound of bDOSts. A further output would need a
     ''' larger array as well as a new button.
     ''' </summary>
-    Private Sub ButtON_DO15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO15.Click
+    Private Sub Button_DO15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DO15.Click
         If bDOSts(15) = 1 Then
             Button_DO15.Text = "DO15[OFF]"
             bDOSts(15) = 0
