@@ -163,7 +163,7 @@ Module PCI8302
     ''' element of an array holding at least nReadSizeWords; nRetSizeWords is passed ByRef for the
     ''' count back.
     ''' </summary>
-    Declare Ansi Function PCI8302_ReadDeviceProAD_Npt Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef ADBufferas As UInt16, ByVal nReadSizeWords As Integer, ByRef nRetSizeWords As Integer) As Boolean
+    Declare Ansi Function PCI8302_ReadDeviceProAD_Npt Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef ADBuffer As UInt16, ByVal nReadSizeWords As Integer, ByRef nRetSizeWords As Integer) As Boolean
     Declare Ansi Function PCI8302_GetDevStatusProAD Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef pADStatus As PCI8302_STATUS_AD) As Boolean
     ''' <summary>
     ''' Same buffer rule as PCI8302_ReadDeviceProAD_Npt.
@@ -190,7 +190,7 @@ Module PCI8302
     ''' OutputRange takes one of the PCI8302_OUTPUT_ values above. The sample goes as a 16-bit
     ''' Short.
     ''' </summary>
-    Declare Ansi Function PCI8302_WriteDeviceDA Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal OutputRange As Integer, ByVal nDADataa As Short, ByVal nDAChannel As Integer) As Boolean
+    Declare Ansi Function PCI8302_WriteDeviceDA Lib "PCI8302" (ByVal hDevice As IntPtr, ByVal OutputRange As Integer, ByVal nDAData As Short, ByVal nDAChannel As Integer) As Boolean
 
     Declare Ansi Function PCI8302_SetDeviceDO Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef bDOSts As Byte) As Boolean
     Declare Ansi Function PCI8302_GetDeviceDI Lib "PCI8302" (ByVal hDevice As IntPtr, ByRef bDISts As Byte) As Boolean
